@@ -220,7 +220,7 @@ Friend Class frmVenPrice
             Dim crv As New BLL.Base.CustomerVendor
             Dim rc As PriceInfoCollection = crv.getVenPrices()
 
-            rc = rc.get_byVen(cCusVen.A03_cDWCode)
+            rc = rc.byVen(cCusVen.A03_cDWCode)
             Common.ListHelper.Sort(rc, PriceInfo.PN().A16_cInvCode)
 
             ' With no prices, a blank row carrying the vendor code is added so the grid always has
@@ -254,7 +254,7 @@ Friend Class frmVenPrice
             Dim rc As New BLL.Base.CustomerVendor
             ' The item code can be edited only while the row's vendor/item pair is not yet stored;
             ' a saved row keeps its code.
-            If rc.getVenPrices.get_byVen(vv.A10_cVenCode).get_byInv(vv.A16_cInvCode) IsNot Nothing Then e.Cancel = True
+            If rc.getVenPrices.byVen(vv.A10_cVenCode).byInv(vv.A16_cInvCode) IsNot Nothing Then e.Cancel = True
 
         End If
     End Sub
@@ -276,7 +276,7 @@ Friend Class frmVenPrice
         If Trim(cp.A16_cInvCode) = "" Then Exit Sub
 
         Dim crv As New BLL.Base.CustomerVendor
-        Dim vv As PriceInfo = crv.getVenPrices(cp.A10_cVenCode).get_byInv(cp.A16_cInvCode)
+        Dim vv As PriceInfo = crv.getVenPrices(cp.A10_cVenCode).byInv(cp.A16_cInvCode)
 
         ' An existing stored record takes the edited price; otherwise the row is inserted as a new
         ' record.
@@ -301,10 +301,10 @@ Friend Class frmVenPrice
 
             Dim bvendor As New BLL.Base.Inventory
             Dim cv As Model.Base.Inventory.InventoryInfoCollection = bvendor.getInventoryInfoCollection()
-            Dim rv As Model.Base.Inventory.InventoryInfo = cv.get_byInvCode(invcode)
+            Dim rv As Model.Base.Inventory.InventoryInfo = cv.byInvCode(invcode)
 
             Dim crv As New BLL.Base.CustomerVendor
-            Dim vv As PriceInfo = crv.getVenPrices.get_byVen(cp.A10_cVenCode).get_byInv(cp.A16_cInvCode)
+            Dim vv As PriceInfo = crv.getVenPrices.byVen(cp.A10_cVenCode).byInv(cp.A16_cInvCode)
 
             ' The pair already exists, so the lookup result is dropped and the row's item fields
             ' are cleared below.
