@@ -8,6 +8,12 @@ Public Class EditTests
         Return String.Join(",", dg.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells(0).Value))
     End Function
 
+    ''' <summary> In the chooser, makes the row that shows code current. </summary>
+    Private Shared Sub Choose(ByVal chooser As Form, ByVal code As String)
+        Dim dg As DataGridView = chooser.Controls("grid")
+        dg.CurrentCell = dg.Rows.Cast(Of DataGridViewRow)().Single(Function(r) r.Cells.Cast(Of DataGridViewCell)().Any(Function(c) code.Equals(c.Value))).Cells(0)
+    End Sub
+
     <Fact>
     Public Sub PickingAnOwnerShowsItsPrices()
         UseData(Base & PriceRow("A10_cVenCode", "V01", "I01", 1) & PriceRow("A10_cVenCode", "V01", "I02", 2))
@@ -62,12 +68,19 @@ Public Class EditTests
         UseData(Base)
         Dim f As Form = Open(2)
         Dim dg2 As DataGridView = Grid(f, "dg2")
-        dg2.CurrentCell = dg2(0, 0)
-        Answer("确定", Sub(m) CType(m.Controls("grid"), DataGridView).CurrentCell = CType(m.Controls("grid"), DataGridView)(0, 1))
-        Raise(dg2, "OnDoubleClick", EventArgs.Empty)
-        Assert.Equal({"选择"}, Answered)
+        ' a double-click on the code cell, then F2 in the cell's editing box
+        Answer("确定", Sub(m) Choose(m, "I02"))
+        Dim cell As Drawing.Rectangle = dg2.GetCellDisplayRectangle(0, 0, False)
+        Raise(dg2, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 2, cell.X + 5, cell.Y + 5, 0))
+        Click(f, "TDefine5")
+        dg2.CurrentCell = dg2(0, 1)
+        dg2.BeginEdit(True)
+        Answer("确定", Sub(m) Choose(m, "I01"))
+        Raise(dg2.EditingControl, "OnKeyDown", New KeyEventArgs(Keys.F2))
+        Assert.Equal({"选择", "选择"}, Answered)
         Assert.Equal("螺母", dg2("存货名称", 0).Value)
-        Assert.Equal("01/I02=0", Prices())
+        Assert.Equal("螺丝", dg2("存货名称", 1).Value)
+        Assert.Equal("01/I01=0 01/I02=0", Prices())
     End Sub
 
     <Fact>
@@ -92,12 +105,9 @@ Public Class EditTests
         Dim f As Form = Open(id)
         Answer("复制(&C)", Sub(m)
                              m.Controls("txtCode2").Text = target
-                             Raise(m.Controls("txtCode1").Controls.OfType(Of TextBox)().Single(), "OnDoubleClick", EventArgs.Empty)
+                             Raise(m.Controls("txtCode1").Controls.OfType(Of TextBox)().Single(), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
                          End Sub)
-        Answer("确定", Sub(m)
-                         Dim dg As DataGridView = m.Controls("grid")
-                         dg.CurrentCell = dg.Rows.Cast(Of DataGridViewRow)().Single(Function(r) r.Cells.Cast(Of DataGridViewCell)().Any(Function(c) source.Equals(c.Value))).Cells(0)
-                     End Sub)
+        Answer("确定", Sub(m) Choose(m, source))
         Answer("OK")
         Answer("关闭(&Q)")
         Click(f, "TDefine4")

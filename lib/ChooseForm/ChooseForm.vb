@@ -21,7 +21,9 @@ Namespace ChooseForm
                                      Dim code As String = Pick(items(), codeName)
                                      If code IsNot Nothing Then land(code)
                                  End Sub
-            AddHandler target.DoubleClick, Sub() open()
+            AddHandler target.MouseDown, Sub(s, e)
+                                             If e.Clicks = 2 Then open()
+                                         End Sub
             AddHandler target.KeyDown, Sub(s, e)
                                            If e.KeyCode <> Keys.F2 Then Return
                                            e.Handled = True
@@ -30,7 +32,7 @@ Namespace ChooseForm
         End Sub
 
         Function Pick(ByVal items As IList, ByVal codeName As String) As String
-            Using f As New Form With {.Text = "选择", .StartPosition = FormStartPosition.CenterParent, .MinimizeBox = False, .ShowInTaskbar = False},
+            Using f As New Form With {.Text = "选择", .Size = New Size(480, 320), .StartPosition = FormStartPosition.CenterParent, .MinimizeBox = False, .ShowInTaskbar = False},
                   grid As New DataGridView With {.Name = "grid", .Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False, .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .DataSource = items},
                   ok As New Button With {.Name = "ok", .Text = "确定", .Dock = DockStyle.Bottom, .DialogResult = DialogResult.OK}
                 f.Controls.Add(grid)
@@ -55,16 +57,24 @@ Namespace ChooseForm.Base
 
     ''' <summary> 选择存货 </summary>
     Public Class Inventory
-        ''' <summary> The pick lands in the column's current cell as if typed: its edit ends, so EndEdit runs. </summary>
+        ''' <summary> The chooser opens from the cell and from its editing box; the pick lands in the column's
+        ''' current cell as if typed: its edit ends, so EndEdit runs. </summary>
         Public Shared Sub addHandlers(ByVal column As Control.DataGridViewZoomColumn, ByVal way As ShowWay, ByVal flag As Boolean)
             Dim grid As DataGridView = column.DataGridView
-            Attach(grid, Function() grid.CurrentCell IsNot Nothing AndAlso grid.CurrentCell.OwningColumn Is column,
-                   Function() New BLL.Base.Inventory().getInventoryInfoCollection(), "A01_cInvCode",
-                   Sub(code)
-                       If Not grid.BeginEdit(True) Then Return
-                       grid.EditingControl.Text = code
-                       grid.EndEdit()
-                   End Sub)
+            Dim applies As Func(Of Boolean) = Function() grid.CurrentCell IsNot Nothing AndAlso grid.CurrentCell.OwningColumn Is column
+            Dim items As Func(Of IList) = Function() New BLL.Base.Inventory().getInventoryInfoCollection()
+            Dim land As Action(Of String) = Sub(code)
+                                                If Not grid.IsCurrentCellInEditMode AndAlso Not grid.BeginEdit(True) Then Return
+                                                grid.EditingControl.Text = code
+                                                grid.EndEdit()
+                                            End Sub
+            Attach(grid, applies, items, "A01_cInvCode", land)
+            Dim hooked As System.Windows.Forms.Control = Nothing
+            AddHandler grid.EditingControlShowing, Sub(s, e)
+                                                       If e.Control Is hooked Then Return
+                                                       hooked = e.Control
+                                                       Attach(hooked, applies, items, "A01_cInvCode", land)
+                                                   End Sub
         End Sub
     End Class
 
