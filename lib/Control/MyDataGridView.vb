@@ -42,6 +42,10 @@ Namespace Control
             InvalidateRow(rowIndex)
         End Sub
 
+        ''' <summary> Mono drops auto-generated columns whenever DataSource changes, even after
+        ''' AutoGenerateColumns turns False; .NET keeps them. When it turns False, each auto-generated
+        ''' column (bound to the DataSource it came from) is swapped for a new column of the same kind,
+        ''' which survives a new DataSource. </summary>
         Protected Overrides Sub OnAutoGenerateColumnsChanged(ByVal e As EventArgs)
             MyBase.OnAutoGenerateColumnsChanged(e)
             If AutoGenerateColumns Then Return
