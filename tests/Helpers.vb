@@ -11,7 +11,7 @@ Public MustInherit Class StoreTest
         User.LoginInfo.UserName = "demo"
     End Sub
 
-    ''' <summary> Two customers (C01 in 0102, C02 in 01), a third one nobody may see, a vendor, items I01 and I02. </summary>
+    ''' <summary> Two customers (C01 in 0102, C02 in 01), a third one nobody may see, two vendors, two categories, items I01 and I02. </summary>
     Protected Const Base As String =
         "<CustomerVendor><A03_cDWCode>C01</A03_cDWCode><A06_cDWCCode>0102</A06_cDWCCode></CustomerVendor>" &
         "<CustomerVendor><A03_cDWCode>C02</A03_cDWCode><A06_cDWCCode>01</A06_cDWCCode></CustomerVendor>" &
