@@ -5,7 +5,12 @@ Module Program
         Select Case args(0)
             Case "form"
                 User.LoginInfo.UserName = args(2)
-                Application.Run(CusVenPrice.Price.CreatePriceForm(CInt(args(1))))
+                Dim f As Form = CusVenPrice.Price.CreatePriceForm(CInt(args(1)))
+                If f Is Nothing Then
+                    Console.WriteLine("No such form: " & args(1))
+                    Return
+                End If
+                Application.Run(f)
             Case "cus"
                 Console.WriteLine(CusVenPrice.Price.getCusPrice(args(1), args(2)))
             Case "ven"
