@@ -132,6 +132,7 @@ Friend Class frmCusCPrice
             Case Me.TS.TDefine4.Name
                 Dim Frm As New frmCopy(1)
                 Frm.ShowDialog()
+                Frm.Dispose()
 
                 Me.RefreshData()
 

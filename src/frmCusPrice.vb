@@ -153,6 +153,7 @@ Friend Class frmCusPrice
                 Dim f As New frmCopy( _
                 ChooseForm.CopyType.价格表)
                 f.ShowDialog()
+                f.Dispose()
 
                 Me.RefreshData()
 

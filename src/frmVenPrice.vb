@@ -145,6 +145,7 @@ Friend Class frmVenPrice
 			Case Me.TS.TDefine4.Name	'拉单~复制
                 Dim frm As New frmCopy(2)
 				frm.ShowDialog()
+				frm.Dispose()
 				RefreshData()
 
 			Case Me.TS.TDefine5.Name

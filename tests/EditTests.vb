@@ -103,7 +103,9 @@ Public Class EditTests
     Public Sub CopyAddsTheSourceItemsTheTargetLacks(ByVal id As Integer, ByVal owner As String, ByVal source As String, ByVal target As String)
         UseData(Base & PriceRow(owner, source, "I01", 1) & PriceRow(owner, source, "I02", 2) & PriceRow(owner, target, "I01", 9))
         Dim f As Form = Open(id)
+        Dim copy As Form = Nothing
         Answer("复制(&C)", Sub(m)
+                             copy = m
                              m.Controls("txtCode2").Text = target
                              Raise(m.Controls("txtCode1").Controls.OfType(Of TextBox)().Single(), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
                          End Sub)
@@ -112,6 +114,7 @@ Public Class EditTests
         Answer("关闭(&Q)")
         Click(f, "TDefine4")
         Assert.Equal({"复制", "选择", "提示", "复制"}, Answered)
+        Assert.True(copy.IsDisposed)
         Assert.Equal(String.Format("{0}/I01=1 {0}/I02=2 {1}/I01=9 {1}/I02=2", source, target), Prices())
     End Sub
 
