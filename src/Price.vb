@@ -23,7 +23,7 @@ Public Class Price
             Dim bllC As New BLL.Base.CustomerVendor
             Dim Price As Double
             Dim pInfo As Model.Base.CustomerVendor.PriceInfo = bllC.getVenPrices(cVenCode).byInv(cInvCode)
-            If pInfo IsNot Nothing Then Price = pInfo.Nuke.A27_iPrice
+            If pInfo IsNot Nothing Then Price = pInfo.A27_iPrice
             ' A zero or missing supplier price falls back to standard cost.
             If Price = 0 Then Price = getInvCost(cInvCode)
             Return Price
@@ -40,12 +40,12 @@ Public Class Price
             Dim bllC As New BLL.Base.CustomerVendor
             Dim Price As Double
             Dim pInfo As Model.Base.CustomerVendor.PriceInfo = bllC.getCusPrices(cCusCode).byInv(cInvCode)
-            If pInfo IsNot Nothing Then Price = pInfo.Nuke.A27_iPrice
+            If pInfo IsNot Nothing Then Price = pInfo.A27_iPrice
             ' A price of 0 counts as missing, so a genuine zero price still falls through to the
             ' category and list prices.
             If Price = 0 Then
                 Dim cInfo As Model.Base.CustomerVendor.Info = bllC.getCustomers.byCode(cCusCode)
-                If cInfo IsNot Nothing Then Price = getCusCPrice(cInfo.Nuke.A06_cDWCCode, cInvCode)
+                If cInfo IsNot Nothing Then Price = getCusCPrice(cInfo.A06_cDWCCode, cInvCode)
             End If
             If Price = 0 Then Price = getInvPrice(cInvCode)
             Return Price
@@ -73,7 +73,7 @@ Public Class Price
             ListHelper.Sort(pInfoC, strSort)
         End With
         ' No matching row returns 0, which lets the caller fall back to the list price.
-        If pInfoC.Count <> 0 Then Return pInfoC(0).Nuke.A27_iPrice
+        If pInfoC.Count <> 0 Then Return pInfoC(0).A27_iPrice
     End Function
 
     ''' <summary> 获取某存货的采购价格 </summary>
@@ -81,7 +81,7 @@ Public Class Price
     Private Shared Function getInvCost(ByVal cInvCode As String) As Double
         Dim bllInv As New BLL.Base.Inventory
         Dim invInfo As Model.Base.Inventory.InventoryInfo = bllInv.getInventoryInfoCollection.byInvCode(cInvCode)
-        If invInfo IsNot Nothing Then Return invInfo.Nuke.A22_iCost
+        If invInfo IsNot Nothing Then Return invInfo.A22_iCost
     End Function
 
     ''' <summary> 获取某存货的销售价格 </summary>
@@ -89,7 +89,7 @@ Public Class Price
     Private Shared Function getInvPrice(ByVal cInvCode As String) As Double
         Dim bllInv As New BLL.Base.Inventory
         Dim invInfo As Model.Base.Inventory.InventoryInfo = bllInv.getInventoryInfoCollection.byInvCode(cInvCode)
-        If invInfo IsNot Nothing Then Return invInfo.Nuke.A24_iPrice
+        If invInfo IsNot Nothing Then Return invInfo.A24_iPrice
     End Function
 
 End Class

@@ -57,8 +57,8 @@ Friend Class frmCopy
         prices1 = trader.getCusPrices(cCode1)
         prices2 = trader.getCusPrices(cCode2)
         For Each p As Model.Base.CustomerVendor.PriceInfo In prices1
-            If prices2.byInv(p.Nuke.A16_cInvCode) Is Nothing Then
-                p.Nuke.A02_cCusCode = cCode2
+            If prices2.byInv(p.A16_cInvCode) Is Nothing Then
+                p.A02_cCusCode = cCode2
                 trader.InsertPriceInfo(p)
             End If
         Next
@@ -71,8 +71,8 @@ Friend Class frmCopy
         prices1 = trader.getCusCPrices(cCode1)
         prices2 = trader.getCusCPrices(cCode2)
         For Each p As Model.Base.CustomerVendor.PriceInfo In prices1
-            If prices2.byInv(p.Nuke.A16_cInvCode) Is Nothing Then
-                p.Nuke.A08_cCusCCode = cCode2
+            If prices2.byInv(p.A16_cInvCode) Is Nothing Then
+                p.A08_cCusCCode = cCode2
                 trader.InsertPriceInfo(p)
             End If
         Next
@@ -85,8 +85,8 @@ Friend Class frmCopy
         prices1 = trader.getVenPrices(cCode1)
         prices2 = trader.getVenPrices(cCode2)
         For Each p As Model.Base.CustomerVendor.PriceInfo In prices1
-            If prices2.byInv(p.Nuke.A16_cInvCode) Is Nothing Then
-                p.Nuke.A10_cVenCode = cCode2
+            If prices2.byInv(p.A16_cInvCode) Is Nothing Then
+                p.A10_cVenCode = cCode2
                 trader.InsertPriceInfo(p)
             End If
         Next

@@ -142,7 +142,7 @@ Friend Class frmCusCPrice
                 Dim oInfos As CustomerVendor.PriceInfoCollection = dg2.DataSource
 
                 Dim newInfo As New CustomerVendor.PriceInfo
-                With newInfo.Nuke
+                With newInfo
                     ' The new row carries the selected category code, so a later save files it
                     ' under that category.
                     .A08_cCusCCode = oInfo.A03_cCode
@@ -157,7 +157,7 @@ Friend Class frmCusCPrice
                 Dim oInfos As CustomerVendor.PriceInfoCollection = dg2.DataSource
 
                 Dim newInfo As New CustomerVendor.PriceInfo
-                With newInfo.Nuke
+                With newInfo
                     .A08_cCusCCode = oInfo.A03_cCode
                 End With
                 ' Inserting at the current row's index puts the new row above the current row.
@@ -175,7 +175,7 @@ Friend Class frmCusCPrice
                     Dim oCustomerBLL As New BLL.Base.CustomerVendor
                     ' The grid row is removed only after the stored price is deleted. On failure
                     ' or an exception it stays.
-                    If oCustomerBLL.DeleteCusCPrice(oInfo.Nuke.A08_cCusCCode, oInfo.Nuke.A16_cInvCode) = Common.ExecResult.成功 Then
+                    If oCustomerBLL.DeleteCusCPrice(oInfo.A08_cCusCCode, oInfo.A16_cInvCode) = Common.ExecResult.成功 Then
                         oInfos.Remove(oInfo)
                         dg2.RebindDataSource()
                     End If
@@ -212,7 +212,7 @@ Friend Class frmCusCPrice
             ' carrying its code to pick an item into.
             If infos.Count = 0 Then '没有价格数据
                 Dim newinfo As New CustomerVendor.PriceInfo
-                With newinfo.Nuke
+                With newinfo
                     .A08_cCusCCode = oGradeBase.A03_cCode
                 End With
                 infos.Add(newinfo)
@@ -236,7 +236,7 @@ Friend Class frmCusCPrice
         If col Is colInvCode Then
             Dim priceInfo As CustomerVendor.PriceInfo = CType(dg2.CurrentRow.DataBoundItem, CustomerVendor.PriceInfo)
             Dim oCustomerBLL As New BLL.Base.CustomerVendor
-            Dim o As CustomerVendor.PriceInfo = oCustomerBLL.getCusCPrices.byCusC(priceInfo.Nuke.A08_cCusCCode).byInv(priceInfo.A16_cInvCode)
+            Dim o As CustomerVendor.PriceInfo = oCustomerBLL.getCusCPrices.byCusC(priceInfo.A08_cCusCCode).byInv(priceInfo.A16_cInvCode)
             If o IsNot Nothing Then
                 e.Cancel = True
             End If
@@ -259,12 +259,12 @@ Friend Class frmCusCPrice
         If Microsoft.VisualBasic.Trim(priceInfo.A16_cInvCode) = "" Then Exit Sub
         '如果没有该数据行
         Dim oCustomerBLL As New BLL.Base.CustomerVendor
-        Dim priceInfo_new As CustomerVendor.PriceInfo = oCustomerBLL.getCusCPrices(priceInfo.Nuke.A08_cCusCCode).byInv(priceInfo.A16_cInvCode)
+        Dim priceInfo_new As CustomerVendor.PriceInfo = oCustomerBLL.getCusCPrices(priceInfo.A08_cCusCCode).byInv(priceInfo.A16_cInvCode)
         ' If a stored row exists for this category and item, only its code and price are updated.
         ' Otherwise the grid row itself is inserted.
         If Not priceInfo_new Is Nothing Then
-            priceInfo_new.Nuke.A16_cInvCode = priceInfo.Nuke.A16_cInvCode
-            priceInfo_new.Nuke.A27_iPrice = priceInfo.Nuke.A27_iPrice
+            priceInfo_new.A16_cInvCode = priceInfo.A16_cInvCode
+            priceInfo_new.A27_iPrice = priceInfo.A27_iPrice
             oCustomerBLL.UpdatePriceInfo(priceInfo_new)
         Else
             oCustomerBLL.InsertPriceInfo(priceInfo)
@@ -285,7 +285,7 @@ Friend Class frmCusCPrice
 
             Dim oCustomerBLL As New BLL.Base.CustomerVendor
             Dim priceInfo_new As CustomerVendor.PriceInfo = _
-            oCustomerBLL.getCusCPrices.byCusC(priceInfo.Nuke.A08_cCusCCode).byInv(priceInfo.A16_cInvCode)
+            oCustomerBLL.getCusCPrices.byCusC(priceInfo.A08_cCusCCode).byInv(priceInfo.A16_cInvCode)
             ' A code that already has a stored price for this category is handled like an unknown
             ' code, and the row's item fields are cleared below.
             If Not priceInfo_new Is Nothing Then

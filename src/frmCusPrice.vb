@@ -165,7 +165,7 @@ Friend Class frmCusPrice
 
                 Dim clt As Model.Base.CustomerVendor.PriceInfoCollection = Me.dg2.DataSource
                 Dim pinfo As New Model.Base.CustomerVendor.PriceInfo
-                pinfo.Nuke.A02_cCusCode = info.A03_cDWCode
+                pinfo.A02_cCusCode = info.A03_cDWCode
                 clt.Add(pinfo)
                 Me.dg2.RebindDataSource()
 
@@ -178,7 +178,7 @@ Friend Class frmCusPrice
 
                 Dim clt As Model.Base.CustomerVendor.PriceInfoCollection = Me.dg2.DataSource
                 Dim pinfo As New Model.Base.CustomerVendor.PriceInfo
-                pinfo.Nuke.A02_cCusCode = info.A03_cDWCode
+                pinfo.A02_cCusCode = info.A03_cDWCode
                 ' The new row goes above the current row.
                 clt.Insert(Me.dg2.CurrentRow.Index, pinfo)
 
@@ -195,7 +195,7 @@ Friend Class frmCusPrice
 
                     ' The price is deleted in storage first. The row leaves the list only on
                     ' Success, so a failed delete keeps it visible.
-                    Dim r As Common.ExecResult = blltemp.DeleteCusPrice(info.Nuke.A02_cCusCode, info.Nuke.A16_cInvCode)
+                    Dim r As Common.ExecResult = blltemp.DeleteCusPrice(info.A02_cCusCode, info.A16_cInvCode)
                     If r = Common.ExecResult.Success Then
                         clt.Remove(info)
                         Me.dg2.RebindDataSource()
@@ -232,7 +232,7 @@ Friend Class frmCusPrice
             ' carrying its code, giving the user a place to pick an item.
             If clt.Count = 0 Then
                 Dim pinfo As New Model.Base.CustomerVendor.PriceInfo
-                pinfo.Nuke.A02_cCusCode = Me.info.A03_cDWCode
+                pinfo.A02_cCusCode = Me.info.A03_cDWCode
                 clt.Add(pinfo)
             End If
 
@@ -262,7 +262,7 @@ Friend Class frmCusPrice
         If column Is colInvCode Then
             Dim pinfo As Model.Base.CustomerVendor.PriceInfo = Me.dg2.CurrentRow.DataBoundItem
             Dim blltemp As New BLL.Base.CustomerVendor
-            Dim pinfo1 As Model.Base.CustomerVendor.PriceInfo = blltemp.getCusPrices.byCus(pinfo.Nuke.A02_cCusCode).byInv( _
+            Dim pinfo1 As Model.Base.CustomerVendor.PriceInfo = blltemp.getCusPrices.byCus(pinfo.A02_cCusCode).byInv( _
             pinfo.A16_cInvCode)
             ' Once the row's item already has a stored price for this customer, its item code can
             ' no longer be edited. Only the price stays editable.
@@ -290,12 +290,12 @@ Friend Class frmCusPrice
         ' Rows with no item code are never saved, so blank and cleared rows stay local only.
         If Trim(pinfo.A16_cInvCode) = "" Then Return
         Dim blltemp As New BLL.Base.CustomerVendor
-        Dim pinfo1 As Model.Base.CustomerVendor.PriceInfo = blltemp.getCusPrices(pinfo.Nuke.A02_cCusCode).byInv(pinfo.A16_cInvCode)
+        Dim pinfo1 As Model.Base.CustomerVendor.PriceInfo = blltemp.getCusPrices(pinfo.A02_cCusCode).byInv(pinfo.A16_cInvCode)
 
         If Not pinfo1 Is Nothing Then
             '更新
-            pinfo1.Nuke.A16_cInvCode = pinfo.Nuke.A16_cInvCode
-            pinfo1.Nuke.A27_iPrice = pinfo.Nuke.A27_iPrice
+            pinfo1.A16_cInvCode = pinfo.A16_cInvCode
+            pinfo1.A27_iPrice = pinfo.A27_iPrice
             Dim res As Common.ExecResult = blltemp.UpdatePriceInfo(pinfo1)
 
         Else
@@ -321,7 +321,7 @@ Friend Class frmCusPrice
             Dim clt As Model.Base.Inventory.InventoryInfoCollection = blltemp.getInventoryInfoCollection
             Dim info As Model.Base.Inventory.InventoryInfo = clt.byInvCode(invcode)
             Dim ret As New BLL.Base.CustomerVendor
-            Dim retfind As Model.Base.CustomerVendor.PriceInfo = ret.getCusPrices.byCus(pinfo.Nuke.A02_cCusCode).byInv( _
+            Dim retfind As Model.Base.CustomerVendor.PriceInfo = ret.getCusPrices.byCus(pinfo.A02_cCusCode).byInv( _
             pinfo.A16_cInvCode)
             ' A duplicate discards the lookup result, so the row is cleared below and the save is
             ' skipped.

@@ -158,7 +158,7 @@ Friend Class frmVenPrice
                 Dim ri As New PriceInfo
                 ' New rows carry the selected vendor's code, so a later save writes them under
                 ' that vendor.
-                ri.Nuke.A10_cVenCode = crv.A03_cDWCode
+                ri.A10_cVenCode = crv.A03_cDWCode
                 rc.Add(ri)
                 dg2.RebindDataSource()
 
@@ -170,7 +170,7 @@ Friend Class frmVenPrice
                 Dim crv As Info = dg1.CurrentRow.DataBoundItem
                 Dim rc As PriceInfoCollection = dg2.DataSource
                 Dim ri As New PriceInfo
-                ri.Nuke.A10_cVenCode = crv.A03_cDWCode
+                ri.A10_cVenCode = crv.A03_cDWCode
                 ' The new row goes in at the current row's index, above it.
                 rc.Insert(dg2.CurrentRow.Index, ri)
                 dg2.RebindDataSource()
@@ -189,7 +189,7 @@ Friend Class frmVenPrice
                     Dim crv As New BLL.Base.CustomerVendor
                     ' The row leaves the list only after the stored record is deleted, so the grid
                     ' never drops a row that is still stored.
-                    If crv.DeleteVenPrice(ri.Nuke.A10_cVenCode, ri.Nuke.A16_cInvCode) = Common.ExecResult.Success Then
+                    If crv.DeleteVenPrice(ri.A10_cVenCode, ri.A16_cInvCode) = Common.ExecResult.Success Then
                         rc.Remove(ri)
                         dg2.RebindDataSource()
                     End If
@@ -228,7 +228,7 @@ Friend Class frmVenPrice
             ' a row to type into, since users cannot add rows directly.
             If rc.Count = 0 Then
                 Dim ri As New PriceInfo
-                ri.Nuke.A10_cVenCode = cCusVen.A03_cDWCode
+                ri.A10_cVenCode = cCusVen.A03_cDWCode
                 rc.Add(ri)
             End If
 
@@ -282,8 +282,8 @@ Friend Class frmVenPrice
         ' An existing stored record takes the edited price; otherwise the row is inserted as a new
         ' record.
         If vv IsNot Nothing Then
-            vv.Nuke.A16_cInvCode = cp.Nuke.A16_cInvCode
-            vv.Nuke.A27_iPrice = cp.Nuke.A27_iPrice
+            vv.A16_cInvCode = cp.A16_cInvCode
+            vv.A27_iPrice = cp.A27_iPrice
             crv.UpdatePriceInfo(vv)
 
         Else

@@ -13,10 +13,6 @@ Namespace Model.Base.CustomerVendor
         Public Property A20_cDef2_DW As String
         Public Property A21_cDef3_DW As String
 
-        Public Function Nuke() As Info
-            Return Me
-        End Function
-
         Public Class PropertyName
             Public A01_Id, A02_bType, A03_cDWCode, A06_cDWCCode, A17_iCreLine, A18_iBalance, A19_cDef1_DW, A20_cDef2_DW, A21_cDef3_DW As String
         End Class
@@ -58,10 +54,6 @@ Namespace Model.Base.CustomerVendor
         Public Property A25_cComUnitCode As String
         Public Property A26_cComUnitName As String
         Public Property A27_iPrice As Double
-
-        Public Function Nuke() As PriceInfo
-            Return Me
-        End Function
 
         Public Class PropertyName
             Public A02_cCusCode, A08_cCusCCode, A10_cVenCode, A16_cInvCode, A17_cInvAddCode, A18_cInvName, A19_cInvStd, A20_cInvCCode, A21_cInvCName,

@@ -17,10 +17,6 @@ Namespace Model.Base.Inventory
         Public Property A33_cDef1_Inv As String
         Public Property A34_cDef2_Inv As String
         Public Property A35_cDef3_Inv As String
-
-        Public Function Nuke() As InventoryInfo
-            Return Me
-        End Function
     End Class
 
     Public Class InventoryInfoCollection
