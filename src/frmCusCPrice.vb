@@ -166,7 +166,7 @@ Friend Class frmCusCPrice
 
             Case Me.TS.TDefine7.Name
                 If dg2.CurrentRow Is Nothing Then Exit Sub
-                If Common.Functions.Speer("确认要删除该行存货价格吗?", "提示") = MsgBoxResult.No Then Exit Sub
+                If Common.Functions.Confirm("确认要删除该行存货价格吗?", "提示") = MsgBoxResult.No Then Exit Sub
 
                 Try
                     Dim oInfos As CustomerVendor.PriceInfoCollection = dg2.DataSource

@@ -185,7 +185,7 @@ Friend Class frmCusPrice
                 Me.dg2.RebindDataSource()
             Case Me.TS.TDefine7.Name   '删行
                 If Me.dg2.CurrentRow Is Nothing Then Exit Sub
-                If Common.Functions.Speer( _
+                If Common.Functions.Confirm( _
                 "确认要删除该行存货价格吗?", "提示") = MsgBoxResult.No Then Return
 
                 Try

@@ -178,7 +178,7 @@ Friend Class frmVenPrice
 			Case Me.TS.TDefine7.Name
 
                 If dg2.CurrentRow Is Nothing Then Return
-                If Common.Functions.Speer("确认要删除该行存货价格吗?", "提示") = MsgBoxResult.No Then Return
+                If Common.Functions.Confirm("确认要删除该行存货价格吗?", "提示") = MsgBoxResult.No Then Return
 
                 Try
                     Dim rc As PriceInfoCollection = dg2.DataSource

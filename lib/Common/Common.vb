@@ -16,7 +16,7 @@ Namespace Common
 
     Public Class Functions
         ''' <summary> 询问是否 </summary>
-        Public Shared Function Speer(ByVal msg As String, ByVal title As String) As MsgBoxResult
+        Public Shared Function Confirm(ByVal msg As String, ByVal title As String) As MsgBoxResult
             Return MsgBox(msg, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, title)
         End Function
     End Class
