@@ -175,7 +175,7 @@ Friend Class frmCusCPrice
                     Dim oCustomerBLL As New BLL.Base.CustomerVendor
                     ' The grid row is removed only after the stored price is deleted. On failure
                     ' or an exception it stays.
-                    If oCustomerBLL.DeleteCusCPrice(oInfo.A08_cCusCCode, oInfo.A16_cInvCode) = Common.ExecResult.成功 Then
+                    If oCustomerBLL.DeleteCusCPrice(oInfo.A08_cCusCCode, oInfo.A16_cInvCode) = Common.ExecResult.Success Then
                         oInfos.Remove(oInfo)
                         dg2.RebindDataSource()
                     End If

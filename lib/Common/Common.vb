@@ -2,7 +2,6 @@ Namespace Common
 
     Public Enum ExecResult As Integer
         Success = 0
-        成功 = 0
         ''' <summary> 没有找到要处理的数据 </summary>
         Failure = 1
     End Enum
