@@ -34,7 +34,6 @@ Friend Class frmCopy
     End Sub
 
     Private Function CheckData() As Boolean
-        Dim isOK As Boolean = True
         If txtCode1.Text = "" Then
             Common.Debug.myMsg("[" & txtCode1.Caption & "]必填", "提示")
             Return False
@@ -47,7 +46,7 @@ Friend Class frmCopy
             Common.Debug.myMsg("[" & txtCode1.Caption & "]与[" & txtCode2.Caption & "]不能相同", "提示")
             Return False
         End If
-        Return isOK
+        Return True
     End Function
 
     Private Sub CopyCus(ByVal cCode1 As String, ByVal cCode2 As String)

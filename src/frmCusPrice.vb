@@ -109,7 +109,6 @@ Friend Class frmCusPrice
 
     Private Sub RefreshData()
         Try
-            Dim blltemp As New BLL.Base.CustomerVendor
             ' Lists only the customers the signed-in user has rights to see.
             Dim clt As Model.Base.CustomerVendor.InfoCollection = DataPower.Power.Create.getCustomer(User.LoginInfo.UserName)
             Me.dg1.DataSource = clt
@@ -296,11 +295,11 @@ Friend Class frmCusPrice
             '更新
             pinfo1.A16_cInvCode = pinfo.A16_cInvCode
             pinfo1.A27_iPrice = pinfo.A27_iPrice
-            Dim res As Common.ExecResult = blltemp.UpdatePriceInfo(pinfo1)
+            blltemp.UpdatePriceInfo(pinfo1)
 
         Else
             '插入
-            Dim res As Common.ExecResult = blltemp.InsertPriceInfo(pinfo)
+            blltemp.InsertPriceInfo(pinfo)
 
         End If
     End Sub

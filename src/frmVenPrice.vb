@@ -107,7 +107,6 @@ Friend Class frmVenPrice
 
 	Private Sub RefreshData()
 		Try
-			Dim B As New BLL.Base.CustomerVendor
 			Dim d As InfoCollection = DataPower.Power.Create.getVendor(User.LoginInfo.UserName)
 
 			dg1.DataSource = d
