@@ -44,10 +44,10 @@ Friend Class frmCusCPrice
         End With
         dg1.ChangeColumnNameAsHeader()
 
-        Dim strFileName As String = Me.GetType.ToString
+        Dim strFormName As String = Me.GetType.ToString
         ' Layouts are keyed by the form's full type name and the grid name. TDefine3 saves under
         ' the same keys, so changing either loses saved layouts.
-        DataGridSetting.DataGridSetting.Create.SettingDataGridView(strFileName, "dg1", dg1)
+        DataGridSetting.DataGridSetting.Create.SettingDataGridView(strFormName, "dg1", dg1)
 
     End Sub
     Private Sub IniDataGridViewColumn_dg2()
@@ -78,8 +78,8 @@ Friend Class frmCusCPrice
         dg2.ChangeColumnNameAsHeader()
         Define.Define.ChangeDataGridViewColumnByDefine(dg2)
 
-        Dim strFileName As String = Me.GetType.ToString
-        DataGridSetting.DataGridSetting.Create.SettingDataGridView(strFileName, "dg2", dg2)
+        Dim strFormName As String = Me.GetType.ToString
+        DataGridSetting.DataGridSetting.Create.SettingDataGridView(strFormName, "dg2", dg2)
 
     End Sub
     Private Sub IniDataGridViewColumn()
@@ -124,10 +124,10 @@ Friend Class frmCusCPrice
             Case Me.TS.TDefine3.Name
 
 
-                Dim strFileName As String = Me.GetType.ToString
-                DataGridSetting.DataGridSetting.Create.SaveDataGridViewSetting(strFileName, "dg1", dg1)
+                Dim strFormName As String = Me.GetType.ToString
+                DataGridSetting.DataGridSetting.Create.SaveDataGridViewSetting(strFormName, "dg1", dg1)
 
-                DataGridSetting.DataGridSetting.Create.SaveDataGridViewSetting(strFileName, "dg2", dg2)
+                DataGridSetting.DataGridSetting.Create.SaveDataGridViewSetting(strFormName, "dg2", dg2)
 
             Case Me.TS.TDefine4.Name
                 Dim Frm As New frmCopy(1)
@@ -259,13 +259,13 @@ Friend Class frmCusCPrice
         If Microsoft.VisualBasic.Trim(priceInfo.A16_cInvCode) = "" Then Exit Sub
         '如果没有该数据行
         Dim oCustomerBLL As New BLL.Base.CustomerVendor
-        Dim priceInfo_new As CustomerVendor.PriceInfo = oCustomerBLL.getCusCPrices(priceInfo.A08_cCusCCode).byInv(priceInfo.A16_cInvCode)
+        Dim storedInfo As CustomerVendor.PriceInfo = oCustomerBLL.getCusCPrices(priceInfo.A08_cCusCCode).byInv(priceInfo.A16_cInvCode)
         ' If a stored row exists for this category and item, only its code and price are updated.
         ' Otherwise the grid row itself is inserted.
-        If Not priceInfo_new Is Nothing Then
-            priceInfo_new.A16_cInvCode = priceInfo.A16_cInvCode
-            priceInfo_new.A27_iPrice = priceInfo.A27_iPrice
-            oCustomerBLL.UpdatePriceInfo(priceInfo_new)
+        If Not storedInfo Is Nothing Then
+            storedInfo.A16_cInvCode = priceInfo.A16_cInvCode
+            storedInfo.A27_iPrice = priceInfo.A27_iPrice
+            oCustomerBLL.UpdatePriceInfo(storedInfo)
         Else
             oCustomerBLL.InsertPriceInfo(priceInfo)
         End If
@@ -284,11 +284,11 @@ Friend Class frmCusCPrice
 
 
             Dim oCustomerBLL As New BLL.Base.CustomerVendor
-            Dim priceInfo_new As CustomerVendor.PriceInfo = _
+            Dim storedInfo As CustomerVendor.PriceInfo = _
             oCustomerBLL.getCusCPrices.byCusC(priceInfo.A08_cCusCCode).byInv(priceInfo.A16_cInvCode)
             ' A code that already has a stored price for this category is handled like an unknown
             ' code, and the row's item fields are cleared below.
-            If Not priceInfo_new Is Nothing Then
+            If Not storedInfo Is Nothing Then
                 MsgBox("该存货价格信息已经存在")
                 inventoryInfo = Nothing
             End If
@@ -319,7 +319,7 @@ Friend Class frmCusCPrice
             End If
             ' The row is saved only when no stored price matched, so a rejected duplicate is never
             ' written.
-            If priceInfo_new Is Nothing Then
+            If storedInfo Is Nothing Then
                 Me.UpdateCurrentRow()
             End If
 

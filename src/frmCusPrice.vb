@@ -189,14 +189,14 @@ Friend Class frmCusPrice
 
                 Try
                     Dim clt As Model.Base.CustomerVendor.PriceInfoCollection = Me.dg2.DataSource
-                    Dim info As Model.Base.CustomerVendor.PriceInfo = Me.dg2.CurrentRow.DataBoundItem
+                    Dim pinfo As Model.Base.CustomerVendor.PriceInfo = Me.dg2.CurrentRow.DataBoundItem
                     Dim blltemp As New BLL.Base.CustomerVendor
 
                     ' The price is deleted in storage first. The row leaves the list only on
                     ' Success, so a failed delete keeps it visible.
-                    Dim r As Common.ExecResult = blltemp.DeleteCusPrice(info.A02_cCusCode, info.A16_cInvCode)
+                    Dim r As Common.ExecResult = blltemp.DeleteCusPrice(pinfo.A02_cCusCode, pinfo.A16_cInvCode)
                     If r = Common.ExecResult.Success Then
-                        clt.Remove(info)
+                        clt.Remove(pinfo)
                         Me.dg2.RebindDataSource()
                     End If
                 Catch ex As Exception
@@ -261,11 +261,11 @@ Friend Class frmCusPrice
         If column Is colInvCode Then
             Dim pinfo As Model.Base.CustomerVendor.PriceInfo = Me.dg2.CurrentRow.DataBoundItem
             Dim blltemp As New BLL.Base.CustomerVendor
-            Dim pinfo1 As Model.Base.CustomerVendor.PriceInfo = blltemp.getCusPrices.byCus(pinfo.A02_cCusCode).byInv( _
+            Dim storedInfo As Model.Base.CustomerVendor.PriceInfo = blltemp.getCusPrices.byCus(pinfo.A02_cCusCode).byInv( _
             pinfo.A16_cInvCode)
             ' Once the row's item already has a stored price for this customer, its item code can
             ' no longer be edited. Only the price stays editable.
-            If Not pinfo1 Is Nothing Then
+            If Not storedInfo Is Nothing Then
                 e.Cancel = True
                 Return
             End If
@@ -289,13 +289,13 @@ Friend Class frmCusPrice
         ' Rows with no item code are never saved, so blank and cleared rows stay local only.
         If Trim(pinfo.A16_cInvCode) = "" Then Return
         Dim blltemp As New BLL.Base.CustomerVendor
-        Dim pinfo1 As Model.Base.CustomerVendor.PriceInfo = blltemp.getCusPrices(pinfo.A02_cCusCode).byInv(pinfo.A16_cInvCode)
+        Dim storedInfo As Model.Base.CustomerVendor.PriceInfo = blltemp.getCusPrices(pinfo.A02_cCusCode).byInv(pinfo.A16_cInvCode)
 
-        If Not pinfo1 Is Nothing Then
+        If Not storedInfo Is Nothing Then
             '更新
-            pinfo1.A16_cInvCode = pinfo.A16_cInvCode
-            pinfo1.A27_iPrice = pinfo.A27_iPrice
-            blltemp.UpdatePriceInfo(pinfo1)
+            storedInfo.A16_cInvCode = pinfo.A16_cInvCode
+            storedInfo.A27_iPrice = pinfo.A27_iPrice
+            blltemp.UpdatePriceInfo(storedInfo)
 
         Else
             '插入
@@ -318,28 +318,28 @@ Friend Class frmCusPrice
 
             Dim blltemp As New BLL.Base.Inventory
             Dim clt As Model.Base.Inventory.InventoryInfoCollection = blltemp.getInventoryInfoCollection
-            Dim info As Model.Base.Inventory.InventoryInfo = clt.byInvCode(invcode)
-            Dim ret As New BLL.Base.CustomerVendor
-            Dim retfind As Model.Base.CustomerVendor.PriceInfo = ret.getCusPrices.byCus(pinfo.A02_cCusCode).byInv( _
+            Dim invInfo As Model.Base.Inventory.InventoryInfo = clt.byInvCode(invcode)
+            Dim bllC As New BLL.Base.CustomerVendor
+            Dim storedInfo As Model.Base.CustomerVendor.PriceInfo = bllC.getCusPrices.byCus(pinfo.A02_cCusCode).byInv( _
             pinfo.A16_cInvCode)
             ' A duplicate discards the lookup result, so the row is cleared below and the save is
             ' skipped.
-            If retfind IsNot Nothing Then
+            If storedInfo IsNot Nothing Then
                 MsgBox("该存货价格信息已经存在")
-                info = Nothing
+                invInfo = Nothing
             End If
 
-            If info IsNot Nothing Then
-                pinfo.A17_cInvAddCode = info.A02_cInvAddCode
-                pinfo.A18_cInvName = info.A03_cInvName
-                pinfo.A19_cInvStd = info.A04_cInvStd
-                pinfo.A20_cInvCCode = info.A05_cInvCCode
-                pinfo.A21_cInvCName = info.A06_cInvCName
-                pinfo.A22_cDef1_Inv = info.A33_cDef1_Inv
-                pinfo.A23_cDef2_Inv = info.A34_cDef2_Inv
-                pinfo.A24_cDef3_Inv = info.A35_cDef3_Inv
-                pinfo.A25_cComUnitCode = info.A10_cComUnitCode
-                pinfo.A26_cComUnitName = info.A11_cComUnitName
+            If invInfo IsNot Nothing Then
+                pinfo.A17_cInvAddCode = invInfo.A02_cInvAddCode
+                pinfo.A18_cInvName = invInfo.A03_cInvName
+                pinfo.A19_cInvStd = invInfo.A04_cInvStd
+                pinfo.A20_cInvCCode = invInfo.A05_cInvCCode
+                pinfo.A21_cInvCName = invInfo.A06_cInvCName
+                pinfo.A22_cDef1_Inv = invInfo.A33_cDef1_Inv
+                pinfo.A23_cDef2_Inv = invInfo.A34_cDef2_Inv
+                pinfo.A24_cDef3_Inv = invInfo.A35_cDef3_Inv
+                pinfo.A25_cComUnitCode = invInfo.A10_cComUnitCode
+                pinfo.A26_cComUnitName = invInfo.A11_cComUnitName
             Else
                 ' With the item code empty, UpdateCurrentRow returns without saving.
                 pinfo.A16_cInvCode = ""
@@ -356,7 +356,7 @@ Friend Class frmCusPrice
             End If
 
 
-            If retfind Is Nothing Then Me.UpdateCurrentRow()
+            If storedInfo Is Nothing Then Me.UpdateCurrentRow()
 
             ' The bound object was changed in code, so the row must be repainted to show the new
             ' values.

@@ -299,8 +299,8 @@ Friend Class frmVenPrice
             Dim col As DataGridViewZoomColumn = sender
             Dim invcode As String = Common.ConvertData.tostr(col.Text, True)
 
-            Dim bvendor As New BLL.Base.Inventory
-            Dim cv As Model.Base.Inventory.InventoryInfoCollection = bvendor.getInventoryInfoCollection()
+            Dim bllInv As New BLL.Base.Inventory
+            Dim cv As Model.Base.Inventory.InventoryInfoCollection = bllInv.getInventoryInfoCollection()
             Dim rv As Model.Base.Inventory.InventoryInfo = cv.byInvCode(invcode)
 
             Dim crv As New BLL.Base.CustomerVendor
